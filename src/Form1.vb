@@ -96,7 +96,7 @@ Public Class Form1
     Private Sub OpenLogfileFolderToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles OpenLogfileFolderToolStripMenuItem.Click
         Try
             ' A failure to start Explorer is shown to the user instead of being raised.
-            Process.Start("explorer.exe", cThisApp.strLogFileFolder)
+            Process.Start("explorer.exe", """" & cThisApp.strLogFileFolder & """")
         Catch ex As Exception
             MsgBox("Can not open the logfile folder : " & cThisApp.strLogFileFolder & vbCrLf & ex.Message, MsgBoxStyle.Critical, cThisApp.strTitle & " , Error")
         End Try
@@ -185,7 +185,7 @@ Public Class Form1
 
 
     Private Sub pboxMap_Click(sender As Object, e As System.EventArgs) Handles pboxMap.Click
-        Const strFilename As String = "D:\HAM\APRSIS\OSMTiles\11\1048\677.png"
+        Dim strFilename As String = OSM_settings.OSM_LocalPath & "\11\1048\677.png"
         ' test the picture handling
         Dim fs As New System.IO.FileStream(strFilename, IO.FileMode.Open, IO.FileAccess.Read)
         pboxMap.Image = System.Drawing.Image.FromStream(fs)
@@ -196,6 +196,11 @@ Public Class Form1
 
     End Sub
 
+
+    Private Sub pboxMap_MouseEnter(sender As Object, e As System.EventArgs) Handles pboxMap.MouseEnter
+        ' Mono sends the wheel to the control that has the focus, so the map takes it.
+        pboxMap.Focus()
+    End Sub
 
     Private Sub pboxMap_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles pboxMap.MouseMove
         set_coordinates(e.X, e.Y)
@@ -253,6 +258,8 @@ Public Class Form1
                 WindowState = FormWindowState.Normal
 
         End Select
+        ' Under Mono the state change leaves the size as it is, so the map is refitted here too.
+        fit_form_content()
     End Sub
     Public Function get_pboxHeight() As Integer
         Return pboxMap.Height

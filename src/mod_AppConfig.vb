@@ -317,9 +317,28 @@ Module mod_AppConfig
     Public Function getAppDataPath() As String
         Dim r As String = My.Computer.FileSystem.SpecialDirectories.ProgramFiles & "\" & Application.CompanyName & "\" & Application.ProductName
         Dim p As String = My.Computer.FileSystem.SpecialDirectories.AllUsersApplicationData
-        p = p.Substring(0, p.LastIndexOf("\"))
+        p = p.Substring(0, p.LastIndexOf(IO.Path.DirectorySeparatorChar))
         Return p
     End Function
+
+    ''' <summary>
+    ''' Appends one line (date and time, type, text) to the log file of the day in the Logs folder.
+    ''' </summary>
+    Public Sub Log(ByVal strText As String, ByVal strType As String, ByVal level As Integer)
+        cThisApp.strLogFileName = Application.ProductName & "_" & Format(Now, "yyyyMMdd") & ".log"
+        IO.File.AppendAllText(cThisApp.strLogFileFolder & "\" & cThisApp.strLogFileName, Format(Now, "yyyy-MM-dd HH:mm:ss") & " " & strType & " " & strText & vbCrLf)
+    End Sub
+
+    ''' <summary>
+    ''' Deletes the files in the Logs folder that are older than LogfileRetentionDays.
+    ''' </summary>
+    Public Sub purge_old_logfiles()
+        For Each strFile As String In IO.Directory.GetFiles(cThisApp.strLogFileFolder)
+            If IO.File.GetLastWriteTime(strFile) < Now.AddDays(-cThisApp.LogfileRetentionDays) Then
+                IO.File.Delete(strFile)
+            End If
+        Next
+    End Sub
 
     ''' <summary>
     ''' cThisApp.strApplication is set in init_app; before that it adds nothing to the text.

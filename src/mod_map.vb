@@ -42,7 +42,7 @@ Module Module1
         If (TL_Lon < BR_Lon) Then
             map_X_to_Lon2 = TL_Lon + X * nResolution
         Else
-            map_X_to_Lon2 = (Form1.pboxWidth - X) * nResolution
+            map_X_to_Lon2 = (Form1.get_pboxWidth() - X) * nResolution
 
         End If
     End Function
@@ -52,7 +52,7 @@ Module Module1
         If (TL_Lat < BR_Lat) Then
             map_Y_to_Lat2 = TL_Lat + Y * nResolution
         Else
-            map_Y_to_Lat2 = BR_Lat + (Form1.pboxHeight - Y) * nResolution
+            map_Y_to_Lat2 = BR_Lat + (Form1.get_pboxHeight() - Y) * nResolution
         End If
     End Function
 
@@ -100,6 +100,24 @@ Module Module1
         'http://wiki.openstreetmap.org/wiki/Zoom_levels
         '
         resolution = 156543.034 * Math.Cos(deg2rad(lat)) / (2 ^ zoom)
+    End Function
+
+    Public Function deg2rad(ByVal deg As Double) As Double
+        deg2rad = deg * Math.PI / 180
+    End Function
+
+    ''' <summary>
+    ''' Column of the OpenStreetMap tile (zoom\x\y.png) that holds the longitude.
+    ''' </summary>
+    Public Function tilex(ByVal lon As Double, ByVal zoom As Integer) As Integer
+        tilex = CInt(Math.Floor((lon + 180) / 360 * (2 ^ zoom)))
+    End Function
+
+    ''' <summary>
+    ''' Row of the OpenStreetMap tile that holds the latitude, counted from the north.
+    ''' </summary>
+    Public Function tiley(ByVal lat As Double, ByVal zoom As Integer) As Integer
+        tiley = CInt(Math.Floor((1 - Math.Log(Math.Tan(deg2rad(lat)) + 1 / Math.Cos(deg2rad(lat))) / Math.PI) / 2 * (2 ^ zoom)))
     End Function
 
     Public Function scale() As Double
@@ -580,7 +598,7 @@ End Module
 
 Module Module2
 
-    Dim pen1 As Pen
+    Dim pen1 As New Pen(Color.Black)
     Dim pen2 As Pen
 
     Dim rectangle As Rectangle
@@ -624,15 +642,17 @@ Module Module2
 
         g.Graphics.DrawEllipse(pen1, nx, ny, nDim, nDim)
 
-        sFilename = "D:\HAM\APRSIS\OSMTiles\" & Coordinates.zoom & "\" & tilex(Coordinates.Lon, Coordinates.zoom) & "\" & tiley(Coordinates.Lat, Coordinates.zoom) & ".png"
+        sFilename = OSM_settings.OSM_LocalPath & "\" & Coordinates.zoom & "\" & tilex(Coordinates.Lon, Coordinates.zoom) & "\" & tiley(Coordinates.Lat, Coordinates.zoom) & ".png"
 
         If Not (System.IO.File.Exists(sFilename)) Then
             sFilename = Application.StartupPath & "\uiview_missing.png"
         End If
 
-        nImage = Bitmap.FromFile(sFilename)
+        Dim fs As New System.IO.FileStream(sFilename, IO.FileMode.Open, IO.FileAccess.Read)
+        nImage = Bitmap.FromStream(fs)
         g.Graphics.DrawImage(nImage, New Rectangle(nx, ny, 256, 256))
         g.Graphics.DrawImage(nImage, New Rectangle(-150, -100, 256, 256))
+        fs.Close()
 
     End Sub
 
