@@ -17,11 +17,14 @@ Public Class Form1
 
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Window geometry is stored before IniWrite so the next Load can restore it. End then
-        ' stops the program at once.
-        cThisApp.MainWindow_Width = Me.Width
-        cThisApp.MainWindow_Height = Me.Height
-        cThisApp.MainWindow_TL_Y = Me.Top
-        cThisApp.MainWindow_TL_X = Me.Left
+        ' stops the program at once. A minimized window stands off screen, so the bounds it
+        ' returns to are stored instead.
+        Dim rBounds As Rectangle = Me.Bounds
+        If Me.WindowState = FormWindowState.Minimized Then rBounds = Me.RestoreBounds
+        cThisApp.MainWindow_Width = rBounds.Width
+        cThisApp.MainWindow_Height = rBounds.Height
+        cThisApp.MainWindow_TL_Y = rBounds.Top
+        cThisApp.MainWindow_TL_X = rBounds.Left
         IniWrite()
         End
     End Sub
@@ -175,6 +178,7 @@ Public Class Form1
         Coordinates.pbox_Width = pboxMap.Width
         Coordinates.dpiX = g.DpiX
         Coordinates.dpiY = g.DpiY
+        g.Dispose()
 
     End Sub
 
@@ -186,9 +190,13 @@ Public Class Form1
 
     Private Sub pboxMap_Click(sender As Object, e As System.EventArgs) Handles pboxMap.Click
         Dim strFilename As String = OSM_settings.OSM_LocalPath & "\11\1048\677.png"
-        ' test the picture handling
+        ' test the picture handling; a missing tile shows the placeholder, as the map does
+        If Not System.IO.File.Exists(strFilename) Then strFilename = Application.StartupPath & "\uiview_missing.png"
         Dim fs As New System.IO.FileStream(strFilename, IO.FileMode.Open, IO.FileAccess.Read)
-        pboxMap.Image = System.Drawing.Image.FromStream(fs)
+        ' An image needs its stream as long as it lives, so the map box gets a copy.
+        Dim nImage As Image = System.Drawing.Image.FromStream(fs)
+        pboxMap.Image = New Bitmap(nImage)
+        nImage.Dispose()
         fs.Close()
     End Sub
 
@@ -303,7 +311,8 @@ Public Class Form1
         ' Non-numeric text leaves the zoom unchanged. The status strip shows a new zoom only after
         ' the next mouse move over the map.
         If IsNumeric(ToolStripComboBox1.Text) Then
-            Coordinates.zoom = CInt(ToolStripComboBox1.Text)
+            ' Kept in 0 to 19, as the mouse wheel keeps it.
+            Coordinates.zoom = CInt(Math.Min(19, Math.Max(0, CDbl(ToolStripComboBox1.Text))))
         End If
     End Sub
 

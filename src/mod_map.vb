@@ -38,17 +38,18 @@ Module Module1
     Private Declare Function InternetGetConnectedState Lib "wininet.dll" (ByRef lpdwFlags As Integer, ByVal dwReserved As Integer) As Boolean
 
     Public Function map_X_to_Lon2(ByVal TL_Lon As Double, ByVal BR_Lon As Double, ByVal X As Integer) As Double
-        Dim nResolution As Double
+        ' Degrees per pixel across the map box, from edge to edge.
+        Dim nResolution As Double = Math.Abs(BR_Lon - TL_Lon) / Form1.get_pboxWidth()
         If (TL_Lon < BR_Lon) Then
             map_X_to_Lon2 = TL_Lon + X * nResolution
         Else
-            map_X_to_Lon2 = (Form1.get_pboxWidth() - X) * nResolution
+            map_X_to_Lon2 = BR_Lon + (Form1.get_pboxWidth() - X) * nResolution
 
         End If
     End Function
 
     Public Function map_Y_to_Lat2(ByVal TL_Lat As Double, ByVal BR_Lat As Double, ByVal Y As Integer) As Double
-        Dim nResolution As Double
+        Dim nResolution As Double = Math.Abs(BR_Lat - TL_Lat) / Form1.get_pboxHeight()
         If (TL_Lat < BR_Lat) Then
             map_Y_to_Lat2 = TL_Lat + Y * nResolution
         Else
@@ -652,6 +653,7 @@ Module Module2
         nImage = Bitmap.FromStream(fs)
         g.Graphics.DrawImage(nImage, New Rectangle(nx, ny, 256, 256))
         g.Graphics.DrawImage(nImage, New Rectangle(-150, -100, 256, 256))
+        nImage.Dispose()
         fs.Close()
 
     End Sub

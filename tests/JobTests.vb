@@ -113,6 +113,10 @@ Public Class JobTests
         MakeTile(11, 1048, 677, Color.Green)
         OnUi(Sub() Raise(f.pboxMap, "OnClick", EventArgs.Empty))
         Assert.Equal(Color.Green.ToArgb(), CType(f.pboxMap.Image, Bitmap).GetPixel(100, 100).ToArgb())
+        ' A missing tile shows the white placeholder.
+        IO.File.Delete(IO.Path.Combine(TileFolder, "11", "1048", "677.png"))
+        OnUi(Sub() Raise(f.pboxMap, "OnClick", EventArgs.Empty))
+        Assert.Equal(Color.White.ToArgb(), CType(f.pboxMap.Image, Bitmap).GetPixel(100, 100).ToArgb())
         OnUi(Sub() f.pboxMap.Image = Nothing)
     End Sub
 

@@ -54,6 +54,15 @@ Public Class RuleTests
             Coordinates.Center_Lat = -30
             Coordinates.pbox_Y = 0
             Assert.Equal(-30 + 1 / 12, map_Y_to_Lat(), 9)
+            ' From the two edges, either way round: the left or top edge at pixel 0.
+            Dim f = Form1()
+            OnUi(Sub()
+                     Dim w As Integer = f.pboxMap.Width, h As Integer = f.pboxMap.Height
+                     Assert.Equal({4, 4.5, 5}, {map_X_to_Lon2(4, 5, 0), map_X_to_Lon2(4, 5, w \ 2), map_X_to_Lon2(4, 5, w)}.Select(Function(v) Math.Round(v, 2)))
+                     Assert.Equal({5, 4}, {map_X_to_Lon2(5, 4, 0), map_X_to_Lon2(5, 4, w)})
+                     Assert.Equal({51, 52}, {map_Y_to_Lat2(51, 52, 0), map_Y_to_Lat2(51, 52, h)})
+                     Assert.Equal({52, 51.5, 51}, {map_Y_to_Lat2(52, 51, 0), map_Y_to_Lat2(52, 51, h \ 2), map_Y_to_Lat2(52, 51, h)}.Select(Function(v) Math.Round(v, 2)))
+                 End Sub)
         Finally
             Coordinates = saved
         End Try
