@@ -135,7 +135,7 @@ Module Module1
 
 
     Public Function latlon2MH(ByVal lengte As Double, ByVal breedte As Double) As String
-        'Major Hokkaido ver 1.1.1
+        'Maidenhead ver 1.1.1
         'Alpha-numeric grid system
         '5.Test for valid input latitude/longitude values.
         'Longitude: -180 to 180, Latitude: -90 to 90
@@ -227,7 +227,7 @@ Module Module1
         breedte = breedte - tmpSubZoneCLat '37.Deduct Sub-zone to obtain degrees for lattitude with respect to relevant Sub-zone.
         strSubZoneLat = CStr(tmpSubZoneLat)
 
-        '38.Collate the positional characters to form the 8 character Major Hokkaido map reference.
+        '38.Collate the positional characters to form the 8 character Maidenhead map reference.
         latlon2MH = strZoneLng & strZoneLat & strSubSquareLng & strSubSquareLat & strSquareLng & strSquareLat & strSubZoneLng & strSubZoneLat
     End Function
 
@@ -237,7 +237,7 @@ Module Module1
     ''' Off using the current culture.
     ''' </summary>
     Public Sub MH2latlon(ByVal strMH As String, ByRef strLat As String, ByRef strLong As String)
-        'Major Hokkaido ver 1.1.1
+        'Maidenhead ver 1.1.1
         'Alpha-numeric grid system
         '5. Prepare reference.
         'Convert mapreference to upper-case, extract and convert MH substring characters to ASCII.
@@ -246,9 +246,9 @@ Module Module1
         Dim nMinutes, nSubMinutes As Double
         Dim LatDegree As Double
         Dim LongDegree As Double
-        'Alpha-numeric grid system valid for Japan (surrounding areas approved)
-        'Latitude: 20N - 47N [latitude zone letter] [latitude zone number]
-        'Longitude: 122E - 150E [longitude zone letter] [longitude zone number]
+        'Alpha-numeric grid system valid worldwide
+        'Latitude: 90S - 90N [latitude zone letter] [latitude zone number]
+        'Longitude: 180W - 180E [longitude zone letter] [longitude zone number]
 
         strMH = UCase(strMH)
         a = Asc(Mid$(strMH, 1, 1))
