@@ -270,9 +270,8 @@ Module mod_AppConfig
         cThisApp.LogfileRetentionDays = oIniFile.GetInteger(Section, "LogfileRetention_days", APP_LOGGING_RETENTION_DAYS)
         cThisApp.MainWindow_Width = oIniFile.GetInteger(Section, "WindowWidth", APP_WINDOW_WIDTH)
         cThisApp.MainWindow_Height = oIniFile.GetInteger(Section, "WindowHeight", APP_WINDOW_HEIGHT)
-        ' The literal 0 here equals APP_WINDOW_TL_X and APP_WINDOW_TL_Y.
-        cThisApp.MainWindow_TL_X = oIniFile.GetInteger(Section, "Window_TL_X", 0)
-        cThisApp.MainWindow_TL_Y = oIniFile.GetInteger(Section, "Window_TL_Y", 0)
+        cThisApp.MainWindow_TL_X = oIniFile.GetInteger(Section, "Window_TL_X", APP_WINDOW_TL_X)
+        cThisApp.MainWindow_TL_Y = oIniFile.GetInteger(Section, "Window_TL_Y", APP_WINDOW_TL_Y)
 
         Section = "Map"
         ' The default locator matches the one frmMapDetails shows on load; keep both in step.

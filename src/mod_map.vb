@@ -651,8 +651,8 @@ Module Module2
 
         Dim fs As New System.IO.FileStream(sFilename, IO.FileMode.Open, IO.FileAccess.Read)
         nImage = Bitmap.FromStream(fs)
-        g.Graphics.DrawImage(nImage, New Rectangle(nx, ny, 256, 256))
-        g.Graphics.DrawImage(nImage, New Rectangle(-150, -100, 256, 256))
+        g.Graphics.DrawImage(nImage, New Rectangle(nx, ny, nDim, nDim))
+        g.Graphics.DrawImage(nImage, New Rectangle(-150, -100, nDim, nDim))
         nImage.Dispose()
         fs.Close()
 
