@@ -89,9 +89,9 @@ Public Class Form1
         strMessage = strMessage & vbCrLf & "Program Path = " & Application.StartupPath
         strMessage = strMessage & vbCrLf & "App Data Path = " & cThisApp.strAppDataPath
         strMessage = strMessage & vbCrLf & "Configuration file = " & cThisApp.strIniFilePath
-        strMessage = strMessage & vbCrLf & vbCrLf & "Window width, height = " & CStr(Me.Width) & ", " & CStr(Me.Height)
-        strMessage = strMessage & vbCrLf & "Window top, left = " & CStr(Me.Top) & ", " & CStr(Me.Left)
-        strMessage = strMessage & vbCrLf & "Screen width, height = " & CStr(Screen.PrimaryScreen.Bounds.Width) & ", " & CStr(Screen.PrimaryScreen.Bounds.Height)
+        strMessage = strMessage & vbCrLf & vbCrLf & "Window width, height = " & Me.Width & ", " & Me.Height
+        strMessage = strMessage & vbCrLf & "Window top, left = " & Me.Top & ", " & Me.Left
+        strMessage = strMessage & vbCrLf & "Screen width, height = " & Screen.PrimaryScreen.Bounds.Width & ", " & Screen.PrimaryScreen.Bounds.Height
 
         MsgBox(strMessage, MsgBoxStyle.MsgBoxSetForeground, cThisApp.strTitle & " Problemsolvinginformation")
     End Sub
@@ -127,14 +127,14 @@ Public Class Form1
         Const strFormatCoord As String = "0"
 
         ' Display the details on the status strip
-        stsMouseXY.Text = "X=" & Format(Coordinates.pbox_X, strFormatCoord) & ", Y=" & CStr(Coordinates.pbox_Y)
+        stsMouseXY.Text = "X=" & Format(Coordinates.pbox_X, strFormatCoord) & ", Y=" & Coordinates.pbox_Y
         stsLatLon.Text = "Lat=" & Format(Coordinates.Lat, strFormatLat) & ", Lon=" & Format(Coordinates.Lon, strFormatLon)
         stsMaidenhead.Text = "MH=" & Coordinates.MH
         stsZoom.Text = "Zoom=" & Format(Coordinates.zoom, "0")
         stsResolution.Text = "Resolution=" & Format(Coordinates.Resolution, "0.00")
         stsScale.Text = "Scale=" & Format(Coordinates.scale, "0.00")
         ' The tile is shown as zoom/x/y, the same order as the zoom\x\y.png folder layout.
-        stsTile.Text = "Tile=" & CStr(Coordinates.zoom) & "/" & CStr(tilex(Coordinates.Lon, Coordinates.zoom)) & "/" & CStr(tiley(Coordinates.Lat, Coordinates.zoom))
+        stsTile.Text = "Tile=" & Coordinates.zoom & "/" & tilex(Coordinates.Lon, Coordinates.zoom) & "/" & tiley(Coordinates.Lat, Coordinates.zoom)
 
     End Sub
 
@@ -156,8 +156,8 @@ Public Class Form1
             iStatusStripHeight = 0
         End If
 
-        Debug.Print("clientsize height = " & CStr(Me.ClientSize.Height))
-        Debug.Print("me  height = " & CStr(Me.Height))
+        Debug.Print("clientsize height = " & Me.ClientSize.Height)
+        Debug.Print("me  height = " & Me.Height)
 
         With pboxMap
             .Top = iMenuHeight
@@ -219,7 +219,7 @@ Public Class Form1
     End Sub
 
     Private Sub pboxMap_MouseWheel(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles pboxMap.MouseWheel
-        Debug.Print("Mouse wheel " & CStr(e.X) & ", " & CStr(e.Y) & ", delta = " & CStr(e.Delta))
+        Debug.Print("Mouse wheel " & e.X & ", " & e.Y & ", delta = " & e.Delta)
         ' Each wheel event moves exactly one zoom level, whatever the size of the delta.
         If e.Delta < 0 Then
             Coordinates.zoom -= 1
