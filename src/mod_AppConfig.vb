@@ -314,7 +314,6 @@ Module mod_AppConfig
     End Sub
 
     Public Function getAppDataPath() As String
-        Dim r As String = My.Computer.FileSystem.SpecialDirectories.ProgramFiles & "\" & Application.CompanyName & "\" & Application.ProductName
         Dim p As String = My.Computer.FileSystem.SpecialDirectories.AllUsersApplicationData
         p = p.Substring(0, p.LastIndexOf(IO.Path.DirectorySeparatorChar))
         Return p

@@ -244,8 +244,6 @@ Module Module1
         Dim a, b, c, d, e, f, g, h As Integer
         Dim nDegrees, nSubDegrees As Integer
         Dim nMinutes, nSubMinutes As Double
-        Dim LatDegree As Double
-        Dim LongDegree As Double
         'Alpha-numeric grid system valid worldwide
         'Latitude: 90S - 90N [latitude zone letter] [latitude zone number]
         'Longitude: 180W - 180E [longitude zone letter] [longitude zone number]
@@ -275,7 +273,6 @@ Module Module1
         End If
         '10.Set latitude with offset applied(deducted) to convert positional array of + values to -/+ above/below equator.
         strLat = nDegrees + nSubDegrees + nMinutes + nSubMinutes - 90
-        LatDegree = Val(strLat)
 
         '11.Derive longitude by stripping out longitude zone characters, evaluate longitude zones as specified.
         nDegrees = (a - Asc("A")) * 20
@@ -290,7 +287,6 @@ Module Module1
         End If
         '14.Set longitude with offset applied(deducted) to convert positional array of + values to -/+ above/below equator
         strLong = nDegrees + nSubDegrees + nMinutes + nSubMinutes - 180
-        LongDegree = CDbl(strLong)
 
     End Sub
 
@@ -384,8 +380,6 @@ Module Module1
         Dim longVer2 As Integer
         Dim longVer3 As Integer
         Dim lngarch As Integer
-
-        s = System.Environment.OSVersion.VersionString
 
         longVer1 = System.Environment.OSVersion.Version.Major
         longVer2 = System.Environment.OSVersion.Version.Minor
