@@ -604,7 +604,7 @@ Module Module2
     ''' Test drawing: both diagonals, a 256-pixel circle centred in the box, and the tile for the
     ''' current position, with a placeholder image used when the tile file is absent.
     ''' </summary>
-    Public Sub test_screen(ByVal pbox As Control, ByVal g As System.Windows.Forms.PaintEventArgs)
+    Public Sub test_screen(ByVal pbox As Control, ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim x1, y1, x2, y2, x_cor, y_cor, x_cor2, y_cor2 As Integer
         Dim sFilename As String
         Dim nImage As Bitmap
@@ -623,8 +623,8 @@ Module Module2
         pbox.BackColor = Color.Red
 
 
-        g.Graphics.DrawLine(pen1, x1, y1, x2, y2)
-        g.Graphics.DrawLine(pen1, x_cor, y_cor, x_cor2, y_cor2)
+        e.Graphics.DrawLine(pen1, x1, y1, x2, y2)
+        e.Graphics.DrawLine(pen1, x_cor, y_cor, x_cor2, y_cor2)
 
         Dim nDim As Integer = 256
         Dim nx As Integer
@@ -635,7 +635,7 @@ Module Module2
         ny = CInt((pbox.Height / 2) - (nDim / 2))
 
 
-        g.Graphics.DrawEllipse(pen1, nx, ny, nDim, nDim)
+        e.Graphics.DrawEllipse(pen1, nx, ny, nDim, nDim)
 
         sFilename = OSM_settings.OSM_LocalPath & "\" & Coordinates.zoom & "\" & tilex(Coordinates.Lon, Coordinates.zoom) & "\" & tiley(Coordinates.Lat, Coordinates.zoom) & ".png"
 
@@ -645,8 +645,8 @@ Module Module2
 
         Dim fs As New System.IO.FileStream(sFilename, IO.FileMode.Open, IO.FileAccess.Read)
         nImage = Bitmap.FromStream(fs)
-        g.Graphics.DrawImage(nImage, New Rectangle(nx, ny, nDim, nDim))
-        g.Graphics.DrawImage(nImage, New Rectangle(-150, -100, nDim, nDim))
+        e.Graphics.DrawImage(nImage, New Rectangle(nx, ny, nDim, nDim))
+        e.Graphics.DrawImage(nImage, New Rectangle(-150, -100, nDim, nDim))
         nImage.Dispose()
         fs.Close()
 
